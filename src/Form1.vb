@@ -181,6 +181,7 @@ Public Class Form1
         Dim stream As System.IO.StreamReader
         Dim sp As String = ":"
 
+        mach.DataSource = Nothing
         mafile.Rows.Clear()
         stream = New System.IO.StreamReader(filename)
 
@@ -218,6 +219,7 @@ Public Class Form1
         End If
         wdir.Text = stream.ReadLine
         np.Value = stream.ReadLine
+        mach.DataSource = Nothing
         mafile.Rows.Clear()
         Dim sp As String = ":"
         While stream.Peek <> -1
@@ -352,7 +354,7 @@ Public Class Form1
         Me.Cursor = Cursors.WaitCursor
         checkhost(mach.SelectedRows)
         Dim i As Integer
-        For i = 0 To mach.SelectedRows.Count - 1
+        For i = mach.SelectedRows.Count - 1 To 0 Step -1
             mach.SelectedRows.Item(i).Selected = False
         Next i
         Me.Cursor = Cursors.Default
