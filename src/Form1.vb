@@ -158,7 +158,7 @@ Public Class Form1
             Dim stream As System.IO.StreamWriter
             stream = New System.IO.StreamWriter(savempil.FileName, False)
             stream.WriteLine(user.Text)
-            stream.WriteLine(passw.Text)
+            stream.WriteLine("")
             stream.WriteLine(dom.Text)
             stream.WriteLine(execut.Text)
             stream.WriteLine(argum.Text)
@@ -281,6 +281,7 @@ Public Class Form1
                     righe(i).Cells(0).Style.BackColor = Color.Red
                     righe(i).Cells(1).Style.BackColor = Color.Red
                 End If
+                client.Close()
             Else
                 righe(i).Cells(0).Style.BackColor = Color.Gray
                 righe(i).Cells(1).Style.BackColor = Color.Gray
@@ -316,6 +317,7 @@ Public Class Form1
             stream.WriteLine(wdir.Items.Item(i).ToString)
         Next
         stream.Close()
+        System.IO.File.Delete(My.Application.Info.DirectoryPath & "\pwdfile")
     End Sub
 
     Private Sub wdir_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles wdir.LostFocus
@@ -343,8 +345,7 @@ Public Class Form1
 
     Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles savemfileas.Click
         If mach.Rows.Count > 0 Then
-            savemach.ShowDialog()
-            If savemach.FileName <> "" Then
+            If savemach.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 savemfile(savemach.FileName, False)
             End If
         End If

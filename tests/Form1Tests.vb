@@ -31,15 +31,15 @@ Public Class Form1Tests
     End Function
 
     ' Clicks a button whose handler opens a modal window (file dialog or message box) and answers it
-    ' with its default button; returns the type of window that was answered.
-    Private Shared Function ClickAndAnswer(button As Button) As String
+    ' with its default button, or cancels it; returns the type of window that was answered.
+    Private Shared Function ClickAndAnswer(button As Button, Optional cancel As Boolean = False) As String
         Dim answered As String = Nothing
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
                                For Each o In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToArray()
                                    t.Stop()
                                    answered = o.GetType().Name
-                                   If o.AcceptButton IsNot Nothing Then o.AcceptButton.PerformClick() Else o.Close()
+                                   If o.AcceptButton IsNot Nothing AndAlso Not cancel Then o.AcceptButton.PerformClick() Else o.Close()
                                Next
                            End Sub
         t.Start()
@@ -135,6 +135,9 @@ Public Class Form1Tests
         f.savemach.FileName = Path.Combine(Work, "copy")
         ClickAndAnswer(f.savemfileas)
         Assert.Equal({"node1:4", "node2:1"}, IO.File.ReadAllLines(f.savemach.FileName))
+        IO.File.Delete(f.savemach.FileName)
+        ClickAndAnswer(f.savemfileas, cancel:=True)
+        Assert.False(IO.File.Exists(Path.Combine(Work, "copy")))
 
         f.Button11.PerformClick()
         Assert.Equal("", f.execut.Text)
@@ -152,7 +155,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub JobFileSavesAndOpensEveryField()
+    Public Sub JobFileSavesAndOpensEveryFieldButThePassword()
         Dim f = StartSignedIn()
         f.execut.Text = "/opt/job/solver"
         f.argum.Text = "-n 10"
@@ -162,13 +165,13 @@ Public Class Form1Tests
         f.np.Value = 3
         f.savempil.FileName = Path.Combine(Work, "job.mpil")
         ClickAndAnswer(f.Button6)
-        Assert.Equal({"alice", "secret", "LAB", "/opt/job/solver", "-n 10", "1", "/opt/job", "3", "node1:2", "node2:1"},
+        Assert.Equal({"alice", "", "LAB", "/opt/job/solver", "-n 10", "1", "/opt/job", "3", "node1:2", "node2:1"},
                      IO.File.ReadAllLines(f.savempil.FileName))
 
         Dim opened = Start()
         opened.openfile.FileName = f.savempil.FileName
         ClickAndAnswer(opened.Button7)
-        Assert.Equal({"alice", "secret", "LAB", "/opt/job/solver", "-n 10", "/opt/job"},
+        Assert.Equal({"alice", "", "LAB", "/opt/job/solver", "-n 10", "/opt/job"},
                      {opened.user.Text, opened.passw.Text, opened.dom.Text, opened.execut.Text, opened.argum.Text, opened.wdir.Text})
         Assert.True(opened.msopt.Checked)
         Assert.Equal(3D, opened.np.Value)
@@ -201,6 +204,8 @@ Public Class Form1Tests
         Dim ranks As String = Path.Combine(Work, "ranks")
         Assert.True(WaitFor(Function() IO.File.Exists(ranks) AndAlso IO.File.ReadAllLines(ranks).Length = 2))
         Assert.Equal({"0 2 localhost", "1 2 localhost"}, IO.File.ReadAllLines(ranks).OrderBy(Function(l) l))
+        f.Button1.PerformClick()
+        Assert.False(IO.File.Exists(Path.Combine(Bin, "pwdfile")))
     End Sub
 
     <Fact>
