@@ -289,13 +289,13 @@ Public Class Form1
         Next
     End Sub
 
-    Private Sub execut_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles execut.LostFocus
+    Private Sub execut_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles execut.LostFocus
         If execut.Text <> "" Then
             execut.Items.Add(execut.Text)
         End If
     End Sub
 
-    Private Sub argum_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles argum.LostFocus
+    Private Sub argum_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles argum.LostFocus
         If argum.Text <> "" Then
             argum.Items.Add(argum.Text)
         End If
@@ -320,7 +320,7 @@ Public Class Form1
         System.IO.File.Delete(My.Application.Info.DirectoryPath & "\pwdfile")
     End Sub
 
-    Private Sub wdir_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles wdir.LostFocus
+    Private Sub wdir_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles wdir.LostFocus
         If wdir.Text <> "" Then
             wdir.Items.Add(wdir.Text)
         End If
@@ -343,7 +343,7 @@ Public Class Form1
         Next
     End Sub
 
-    Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles savemfileas.Click
+    Private Sub savemfileas_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles savemfileas.Click
         If mach.Rows.Count > 0 Then
             If savemach.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 savemfile(savemach.FileName, False)
