@@ -44,21 +44,21 @@ Public Class Form1
 
         If System.IO.File.Exists(My.Application.Info.DirectoryPath & "\cache") = True Then
             stream = New System.IO.StreamReader(My.Application.Info.DirectoryPath & "\cache")
-            Dim pzo As Integer = 0
+            Dim section As Integer = 0
             While stream.Peek <> -1
                 Dim stringa As String = stream.ReadLine
                 If stringa = "#args" Then
-                    pzo = 1
+                    section = 1
                 ElseIf stringa = "#wdir" Then
-                    pzo = 2
+                    section = 2
                 End If
-                If pzo = 0 And stringa <> "#args" And stringa <> "#wdir" Then
+                If section = 0 And stringa <> "#args" And stringa <> "#wdir" Then
                     execut.Items.Add(stringa)
                 End If
-                If pzo = 1 And stringa <> "#args" And stringa <> "#wdir" Then
+                If section = 1 And stringa <> "#args" And stringa <> "#wdir" Then
                     argum.Items.Add(stringa)
                 End If
-                If pzo = 2 And stringa <> "#args" And stringa <> "#wdir" Then
+                If section = 2 And stringa <> "#args" And stringa <> "#wdir" Then
                     wdir.Items.Add(stringa)
                 End If
             End While
@@ -80,16 +80,16 @@ Public Class Form1
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        Dim fd As String
+        Dim cmdline As String
         Dim pwd As String
         If user.Text <> "" And passw.Text <> "" And dom.Text <> "" And mach.Rows.Count > 1 And execut.Text <> "" Then
             savemfile(My.Application.Info.DirectoryPath & "\launchtemp.txt", True)
 
-            fd = ""
+            cmdline = ""
             If msopt.Checked = True Then
-                fd = "mpiexecms "
+                cmdline = "mpiexecms "
             Else
-                fd = "mpiexec "
+                cmdline = "mpiexec "
             End If
 
             If msopt.Checked = False Then
@@ -98,10 +98,10 @@ Public Class Form1
                 stream1.WriteLine(dom.Text & "\" & user.Text)
                 stream1.WriteLine(passw.Text)
                 stream1.Close()
-                fd = fd & "-pwdfile """ & My.Application.Info.DirectoryPath & "\pwdfile"" "
+                cmdline = cmdline & "-pwdfile """ & My.Application.Info.DirectoryPath & "\pwdfile"" "
             End If
 
-            fd = fd & "-np " & np.Value & " "
+            cmdline = cmdline & "-np " & np.Value & " "
             If wdir.Text = "" Then
                 Try
                     If msopt.Checked = True Then
@@ -113,10 +113,10 @@ Public Class Form1
 
                 End Try
             End If
-            fd = fd & "-dir """ & wdir.Text & """ "
-            fd = fd & "-machinefile """ & macfile & """ "
-            fd = fd & """" & execut.Text & """ "
-            fd = fd & argum.Text
+            cmdline = cmdline & "-dir """ & wdir.Text & """ "
+            cmdline = cmdline & "-machinefile """ & macfile & """ "
+            cmdline = cmdline & """" & execut.Text & """ "
+            cmdline = cmdline & argum.Text
 
             pwd = passw.Text
             Dim sec As New System.Security.SecureString()
@@ -127,8 +127,8 @@ Public Class Form1
                 Next
                 .MakeReadOnly()
             End With
-            System.Diagnostics.Process.Start("cmd.exe", " /K " & fd, user.Text, sec, dom.Text)
-            lanciato.Text = "cmd.exe /K " & fd
+            System.Diagnostics.Process.Start("cmd.exe", " /K " & cmdline, user.Text, sec, dom.Text)
+            lanciato.Text = "cmd.exe /K " & cmdline
         Else
             MsgBox("Fill all required fields before launch. Machines must be more than one.")
         End If
@@ -254,24 +254,24 @@ Public Class Form1
         For i = 0 To righe.Count - 1
             Dim hostname As String
             hostname = righe(i).Cells(0).Value
-            Dim localPort As Integer = 8676
+            Dim port As Integer = 8676
             If msopt.Checked = True Then
-                localPort = 8677
+                port = 8677
             End If
             If ssh.Checked = True Then
-                localPort = 22
+                port = 22
             End If
             Dim ipAddress As IPAddress
-            Dim hok As Boolean = False
+            Dim hostNotFound As Boolean = False
             Try
                 ipAddress = System.Net.Dns.GetHostEntry(hostname).AddressList(0)
             Catch ex As System.Exception
-                hok = True
+                hostNotFound = True
             End Try
-            If hok = False Then
+            If hostNotFound = False Then
                 Dim client As New TcpClient()
                 Try
-                    client.Connect(hostname, localPort)
+                    client.Connect(hostname, port)
                 Catch ex As Exception
                 End Try
                 If (client.Connected) Then
