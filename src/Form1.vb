@@ -81,7 +81,6 @@ Public Class Form1
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         Dim cmdline As String
-        Dim pwd As String
         If user.Text <> "" And passw.Text <> "" And dom.Text <> "" And mach.Rows.Count > 1 And execut.Text <> "" Then
             savemfile(My.Application.Info.DirectoryPath & "\launchtemp.txt", True)
 
@@ -118,11 +117,10 @@ Public Class Form1
             cmdline = cmdline & """" & execut.Text & """ "
             cmdline = cmdline & argum.Text
 
-            pwd = passw.Text
             Dim sec As New System.Security.SecureString()
             Dim chr As Char
             With sec
-                For Each chr In pwd.ToCharArray
+                For Each chr In passw.Text.ToCharArray
                     .AppendChar(chr)
                 Next
                 .MakeReadOnly()
@@ -189,7 +187,7 @@ Public Class Form1
 
         While stream.Peek <> -1
             Dim stringa As String = stream.ReadLine
-            Dim results(2) As String
+            Dim results() As String
             results = stringa.Split(sp.ToCharArray, StringSplitOptions.RemoveEmptyEntries)
             If results.Length >= 2 Then
                 mafile.Rows.Add(results(0), results(1))
@@ -224,7 +222,7 @@ Public Class Form1
         Dim sp As String = ":"
         While stream.Peek <> -1
             Dim stringa As String = stream.ReadLine
-            Dim results(2) As String
+            Dim results() As String
             results = stringa.Split(sp.ToCharArray, StringSplitOptions.RemoveEmptyEntries)
             If results.Length >= 2 Then
                 mafile.Rows.Add(results(0), results(1))
@@ -330,11 +328,10 @@ Public Class Form1
         Dim i As Integer
         If mach.SelectedRows.Count = 0 Then Exit Sub
         For i = 0 To mach.SelectedRows.Count - 1
-            Dim pwd As String = passw.Text
             Dim sec As New System.Security.SecureString()
             Dim chr As Char
             With sec
-                For Each chr In pwd.ToCharArray
+                For Each chr In passw.Text.ToCharArray
                     .AppendChar(chr)
                 Next
                 .MakeReadOnly()
@@ -388,11 +385,10 @@ Public Class Form1
         Dim i As Integer
         If mach.SelectedRows.Count = 0 Then Exit Sub
         For i = 0 To mach.SelectedRows.Count - 1
-            Dim pwd As String = passw.Text
             Dim sec As New System.Security.SecureString()
             Dim chr As Char
             With sec
-                For Each chr In pwd.ToCharArray
+                For Each chr In passw.Text.ToCharArray
                     .AppendChar(chr)
                 Next
                 .MakeReadOnly()
